@@ -1,0 +1,7 @@
+#Region " Enumederation "
+
+#End Region
+
+#Region " Const, Type, Private Global Variables "
+
+#End Region
