@@ -651,7 +651,7 @@ Friend Module basCommForm
         ' position existed.
         pGetSaveFormSetting = eRetCode.failed
 
-        strPath = pGetPath2NasubyAppSettingExeRoute()
+        strPath = pGetPath2GalratecAppSettingExeRoute()
         pCreatePath(strPath)
 
 

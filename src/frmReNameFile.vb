@@ -365,6 +365,7 @@ Public Class frmReNameFile
         Dim retcode As eRetCode
         Dim i As Integer = 0
         Dim pinfFiles() As pinfFile
+        Dim dblTimeSecond As Double = 0
 
         Dim lngResult As Long = 0
         ' Any error jumps to L0, so the label is hidden and the status is reset even when the scan
@@ -391,7 +392,7 @@ Public Class frmReNameFile
 
         ' strPath is only tested for empty above. The listing itself always reads
         ' TxtPathMoto.Text.
-        retcode = pGetPath2FileListNet(TxtPathMoto.Text, pinfFiles)
+        retcode = pGetPath2FileListNet(TxtPathMoto.Text, pinfFiles, dblTimeSecond)
 
         If retcode = eRetCode.failed Then
             If bolSetListBox Then
