@@ -88,6 +88,10 @@ Public Class frmReNameFile
                 ' backwards.
                 Me.ProcessTabKey(Not e.Shift)
                 e.Handled = True
+            Case Keys.F1
+                '更新履歴
+                Dim frm As New frmUpDateHistory
+                frm.ShowDialog(Me)
         End Select
     End Sub
 
