@@ -23,6 +23,18 @@ Module FormHelper
     End Function
 
     ''' <summary>
+    ''' The names of the files in the folder, sorted.
+    ''' </summary>
+    Function DiskFiles(strPath As String) As List(Of String)
+        Dim lst As New List(Of String)
+        For Each strFile As String In Directory.GetFiles(strPath)
+            lst.Add(Path.GetFileName(strFile))
+        Next
+        lst.Sort()
+        Return lst
+    End Function
+
+    ''' <summary>
     ''' Shows a frmReNameFile as the program does, runs the test on it and closes it.
     ''' </summary>
     Sub WithForm(objTest As Action(Of frmReNameFile))

@@ -118,11 +118,7 @@ Public Class frmReNameFileTests
 
                      frm.CmdStart.PerformClick()
 
-                     Dim lstDisk As New List(Of String)
-                     For Each strFile In Directory.GetFiles(strPath)
-                         lstDisk.Add(Path.GetFileName(strFile))
-                     Next
-                     lstDisk.Sort()
+                     Dim lstDisk = DiskFiles(strPath)
                      Assert.Equal({"cd01.txt", "cd02.txt", "zz.dat"}, lstDisk)
                      Dim lstLog = Items(frm.lstLog)
                      Assert.Contains("ReName:abc 01　-old.txt", lstLog)
@@ -147,10 +143,7 @@ Public Class frmReNameFileTests
 
                      frm.CmdStart.PerformClick()
 
-                     Dim lstDisk As New List(Of String)
-                     For Each strFile In Directory.GetFiles(strPath)
-                         lstDisk.Add(Path.GetFileName(strFile))
-                     Next
+                     Dim lstDisk = DiskFiles(strPath)
                      Assert.Equal(3, lstDisk.Count)
                      Assert.Contains("a_y.txt", lstDisk)
                      Assert.Contains(strMarked, lstDisk)
