@@ -282,9 +282,8 @@ Module basComm
         ' double-byte character uses two units of intLen.
         intSpace = intLen - pLenByte(strIn)
         If intSpace > 0 Then
-            ' The loop runs intSpace + 1 times: "ab" with intLen 5 gives intSpace 3 and four
-            ' appended spaces.
-            For i = 0 To intSpace
+            ' "ab" with intLen 5 gives intSpace 3 and three appended spaces.
+            For i = 1 To intSpace
                 SpBuilder.Append(" ")
             Next
         End If
@@ -301,8 +300,8 @@ Module basComm
 
         intSpace = intLen - pLenByte(strIn)
         If intSpace > 0 Then
-            ' Runs intSpace + 1 times, as in pAddRightSpace.
-            For i = 0 To intSpace
+            ' Runs intSpace times, as in pAddRightSpace.
+            For i = 1 To intSpace
                 strRet = " " & strRet
             Next
         End If
@@ -518,7 +517,7 @@ Module basComm
                     '前の文字列(or先頭から起点まで)+置き換え後の文字
                     startStr = startStr & Mid(inMoji, Retrytemp, rStrPoint - Retrytemp) & afterMoji
                     '置き換え元の文字列の存在場所を検索
-                    instrNextPoint = InStr(rStrPoint + beforeMoji_len + 1, inMoji, beforeMoji)
+                    instrNextPoint = InStr(rStrPoint + beforeMoji_len, inMoji, beforeMoji)
 
                     If instrNextPoint Then
                     Else
@@ -536,10 +535,9 @@ Module basComm
                 '置き換え対象がなくなった時点で終了
             End If
 
-            ' startStr stays empty both when nothing matched and when every match was replaced by
-            ' an empty afterMoji, so both cases return the input unchanged; replacing "ab" in "ab"
-            ' with "" gives "ab".
-            If startStr = "" Then
+            ' Only a pass without any match returns the input unchanged; replacing "ab" in "ab" with
+            ' "" gives "".
+            If startStr = "" And rStrPoint = 0 Then
                 startStr = inMoji
                 Exit For
             End If
@@ -685,7 +683,7 @@ Module basComm
                 strRet = Replace(strRet, """", StrConv("""", VbStrConv.Wide))
                 strRet = Replace(strRet, "<", StrConv("<", VbStrConv.Wide))
                 strRet = Replace(strRet, ">", StrConv(">", VbStrConv.Wide))
-                strRet = Replace(strRet, ".", StrConv(".", VbStrConv.Wide))
+                strRet = Replace(strRet, "|", StrConv("|", VbStrConv.Wide))
             Else
                 strRet = Replace(strRet, "\", strConvM)
                 strRet = Replace(strRet, "/", strConvM)
@@ -791,6 +789,8 @@ Module basComm
             Else
                 infM.ErrMsg = ex.Message & vbCrLf & ex.InnerException.Message
             End If
+        Finally
+            objSmtp.Dispose()
         End Try
         '------------
         ' RETURN
@@ -1004,7 +1004,7 @@ Module basComm
             Return System.Text.Encoding.GetEncoding("shift-jis").GetByteCount(strA)
         End If
     End Function
-    Public Function pIn2Date(varIn As Object, Optional strFormat As String = "yyyy/mm/dd") As String
+    Public Function pIn2Date(varIn As Object, Optional strFormat As String = "yyyy/MM/dd") As String
         pIn2Date = ""
 
         If IsNull(varIn) Then
@@ -1024,7 +1024,7 @@ Module basComm
 
     '引数 user/pass@conn の分解
     Public Function pInCommand2UserPassConnA(strCmd As String, ByRef rUser As String, ByRef rPass As String, ByRef rConn As String, ByRef rMsg As String) As eRetCode
-        Dim rRetcode As eRetCode = eRetCode.ok
+        Dim rRetcode As eRetCode = eRetCode.failed
         Dim strArray() As String
         ReDim strArray(0)
 
@@ -1079,6 +1079,7 @@ Module basComm
             ' days-hours:minutes: 90061 seconds gives "01-01:01". An empty string means the
             ' counter could not be read.
             Dim up As Single = pc.NextValue()
+            pc.Dispose()
             '秒数をTimeSpanオブジェクトに変換
             Dim ts As TimeSpan = TimeSpan.FromSeconds(up.ToString)
             '日数、時間、分を取り出す
@@ -1472,10 +1473,9 @@ Module basComm
     '文字コード推定
     Public Function pGetCode(strCheck As String) As Encoding
 
-        ' The checks below scan the UTF-16LE bytes of the string, not raw file bytes. An ASCII
-        ' character followed by another ASCII character gives a 0x00 byte followed by a byte up to
-        ' 0x7F, so "ab" (bytes 61 00 62 00) returns Encoding.Unicode from the first loop.
-        Dim data As Byte() = Encoding.Unicode.GetBytes(strCheck)
+        ' strCheck holds the raw file bytes one per character, as read with ISO-8859-1 (28591),
+        ' which gives them back unchanged for the checks below.
+        Dim data As Byte() = Encoding.GetEncoding(28591).GetBytes(strCheck)
         Dim b1 As Byte, b2 As Byte, b3 As Byte, b4 As Byte
 
         Dim n As Integer = data.Length, i As Integer
@@ -1802,7 +1802,7 @@ Module basComm
                 ts.Hours,
                 ts.Minutes,
                 ts.Seconds,
-                ts.Milliseconds / 10)
+                ts.Milliseconds \ 10)
         Catch ex As Exception
             Return ""
         End Try

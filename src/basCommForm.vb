@@ -22,8 +22,11 @@ Friend Module basCommForm
     Private mlngHandleToHookProc As Long
     Private mlngX As Long = 0
     Private mlngY As Long = 0
+    Private Delegate Function pdlgHookProc(nCode As Integer, wParam As Integer, lParam As Integer) As Integer
+    ' The delegate is kept here so that it is not collected while the hook is set.
+    Private mdlgHookProc As pdlgHookProc = AddressOf MsgboxAtXyEq00CBTHookProc
     Private Declare Function SetWindowsHookEx Lib "user32.dll" Alias "SetWindowsHookExA" _
-                                              (ByVal idHook As Integer, ByVal lpfn As Integer, _
+                                              (ByVal idHook As Integer, ByVal lpfn As pdlgHookProc, _
                                                ByVal hMod As Integer, ByVal dwThreadId As Integer) As Integer
     Private Declare Function SetWindowPos Lib "user32.dll" _
                             (ByVal hWnd As Integer, ByVal hWndInsertAfter As Integer, _
@@ -31,6 +34,7 @@ Friend Module basCommForm
                             ByVal cx As Integer, ByVal cy As Integer, _
                             ByVal wFlags As Integer) As Integer                 'SetWindowPosメソッドのお宣言
     Private Declare Function UnhookWindowsHookEx Lib "user32.dll" (ByVal hHook As Integer) As Integer
+    Private Declare Function GetCurrentThreadId Lib "kernel32.dll" () As Integer
     Private Const WM_SETREDRAW As Integer = 11   ' 描画をセットするメッセージコード（定数）
     Private Const SPI_GETWORKAREA As Integer = 48
     Private Declare Function SystemParametersInfo Lib "USER32" Alias "SystemParametersInfoA" _
@@ -158,15 +162,14 @@ Friend Module basCommForm
         'bolUpperがｙｅｓなら大文字チェックする
 
         If bolUpper Then
-            ' Items are always upper-cased below, so with bolUpper False only a text already in
-            ' upper case can match.
+            ' Items are upper-cased below only with bolUpper, so without it the match is exact.
             strItemText = UCase(strText)
         Else
             strItemText = strText
         End If
 
         For L = 0 To objCmb.Items.Count - 1
-            If strItemText = UCase(objCmb.Items(L)) Then
+            If strItemText = If(bolUpper, UCase(objCmb.Items(L)), CStr(objCmb.Items(L))) Then
                 bolFind = True
                 Exit For
             End If
@@ -856,7 +859,7 @@ Friend Module basCommForm
                     Loop Until strBuff Is Nothing
                     sr.Close()
                 Catch ex As Exception
-
+                    Return eRetCode.failed
                 End Try
             End If
             ' After loading, the first item becomes the selection.
@@ -892,7 +895,7 @@ Friend Module basCommForm
 
                 sw.Close()
             Catch ex As Exception
-
+                Return eRetCode.failed
             End Try
 
         End If
@@ -1102,9 +1105,9 @@ Friend Module basCommForm
         lngX = coord.x * 15
         lngY = coord.y * 15
 
-        If lngX > Screen.PrimaryScreen.Bounds.Width / 2 Then
+        If lngX > Screen.PrimaryScreen.Bounds.Width * 15 / 2 Then
             'X座標がディスプレイの幅の1/2を超えているか調べる
-            If lngX + 1867.5 > Screen.PrimaryScreen.Bounds.Width Then
+            If lngX + 1867.5 > Screen.PrimaryScreen.Bounds.Width * 15 Then
                 'x+1867.5がはみ出すならx-3735
                 mlngX = lngX - 3735
             Else
@@ -1118,9 +1121,9 @@ Friend Module basCommForm
             mlngX = 0
         End If
 
-        If lngY > Screen.PrimaryScreen.Bounds.Height / 2 Then
+        If lngY > Screen.PrimaryScreen.Bounds.Height * 15 / 2 Then
             'Y座標がデスクトップの高さの半分を超えているか調べる
-            If lngY + 1375.5 > Screen.PrimaryScreen.Bounds.Height Then
+            If lngY + 1375.5 > Screen.PrimaryScreen.Bounds.Height * 15 Then
                 'y+1375.5がはみ出すならy-1768.5
                 mlngY = lngY - 1768.5
             Else
@@ -1137,6 +1140,8 @@ Friend Module basCommForm
         ' 1132 / 15 is about 75 pixels.
         mlngX = mlngX / 15
         mlngY = mlngY / 15
+        ' WH_CBT(5)のフックをこのスレッドに設定し、表示時にMsgboxAtXyEq00CBTHookProcで移動する
+        mlngHandleToHookProc = SetWindowsHookEx(5, mdlgHookProc, 0, GetCurrentThreadId())
         pMsgBoxXy = MsgBox(strMsg, intBt, strTitle)
 
     End Function
