@@ -626,7 +626,7 @@ Module basFile
         ' 0 and the path is handled as a file.
         retTypeFile = GetAttr(filePathName)
 
-        If retTypeFile = vbDirectory Then
+        If (retTypeFile And vbDirectory) = vbDirectory Then
 
             pGetFilePathName2LastPathName = pGetFilePathName2FileName(filePathName)
 
@@ -840,7 +840,7 @@ Module basFile
                                                     System.IO.SearchOption.TopDirectoryOnly)
             End If
 
-            cntFiles = UBound(setfiles)
+            cntFiles = setfiles.Length
         Catch ex As Exception
         End Try
 
@@ -904,6 +904,7 @@ Module basFile
             strExt = Split(strExtend, ",")
             ReDim arrExt(UBound(strExt))
             For i = 0 To UBound(strExt)
+                If Left(strExt(i), 1) = "." Then strExt(i) = Mid(strExt(i), 2)
                 arrExt(i) = "*." & strExt(i)
             Next
         End If
@@ -1053,7 +1054,7 @@ Module basFile
             '" " , "無ければ拡張子指定なし
 
             '指定されている拡張子 ,区第り
-            strExtend1 = Split(strExtend, ",")
+            strExtend1 = Split(Replace(strExtend, ".", ""), ",")
 
         End If
 
@@ -1098,9 +1099,9 @@ Module basFile
                     Else
                         For j = 0 To UBound(strExtend1)
 
-                            ' Extend is lower case without a dot, so each entry in strExtend only
-                            ' matches when written without a dot and without spaces, for example
-                            ' "jpg,png".
+                            ' Extend is lower case without a dot, and the dots were taken out of
+                            ' strExtend, so "jpg,png" and ".jpg,.png" match alike; an entry must
+                            ' be written without spaces.
                             If filInfo.Extend = strExtend1(j) Then
                                 bolExtHit = True
                                 Exit For
@@ -1389,6 +1390,7 @@ Done:
                 filInfo = pGetFileInfo(strPath1, bolWaitMode)
 
 
+                bolHit = False
                 If filInfo.retCode = basComm.eRetCode.ok Then
 
                     bolHit = True
@@ -1651,7 +1653,8 @@ Done:
 
         'セクションとキーを指定してINIファイルに値を書き込む
         intRet = WritePrivateProfileString(strSectionName, strKeyName, strData, miniFileName)
-        pAPISaveIni = basComm.eRetCode.ok
+        ' The API returns 0 when the file could not be written.
+        pAPISaveIni = If(intRet = 0, basComm.eRetCode.failed, basComm.eRetCode.ok)
 
     End Function
 
@@ -2009,10 +2012,15 @@ TheExit:
 
         End Try
 
-        ' Write errors are shown in a message box rather than returned.
+        ' Write errors are shown in a message box and returned as failed, after the file is closed.
         If errDescription <> "" Then
+            Try
+                br.Close()
+            Catch ex As Exception
+            End Try
             errDescription = "保存に失敗しました." & vbCrLf & errDescription
             MsgBox(errDescription, MsgBoxStyle.Critical, "確認")
+            Return basComm.eRetCode.failed
         End If
 
         Return basComm.eRetCode.ok

@@ -465,7 +465,7 @@ L0:
 
         ' The timestamp is taken once per run, so every clash in this pass gets the same prefix.
         ' The marker text must keep starting with "×重複_[" to match the check in the loop.
-        strSameConst = "×重複_[" & Format(Now, "yyyyMMdd-hhmmss") & "]_"
+        strSameConst = "×重複_[" & Format(Now, "yyyyMMdd-HHmmss") & "]_"
 
         '入力制御---------------------
         'In folder
@@ -583,7 +583,9 @@ L0:
                         '変更ファイル名があるか.
                         retcode = pChk_File(str2File)
 
-                        If retcode = eRetCode.ok Then
+                        ' A name that differs only in letter case finds the source itself, which
+                        ' is no clash on a case-insensitive file system.
+                        If retcode = eRetCode.ok And StrComp(str1File, str2File, CompareMethod.Text) <> 0 Then
                             'file exist
                             'ログ表示...["重複ファイル"]
 
@@ -604,7 +606,11 @@ L0:
                                 'システム生成.
                                 'ログ表示...["重複ファイル"]
                                 strMsg = "--> 元ファイル名を置換しました." & strItem
-                                FileSystem.Rename(str1File, strItem)
+                                Try
+                                    FileSystem.Rename(str1File, strItem)
+                                Catch ex As Exception
+                                    strMsg = "--> 処理エラー:" & strItem & ":" & ex.Message
+                                End Try
                                 LstLogErr.Items.Add(strMsg)
 
                             End If
@@ -692,6 +698,7 @@ L1:         Next
                 rStreamReader.Close()
 
             Catch ex As Exception
+                rStreamReader.Close()
                 outputStr = "GetSaveNameList、読み込みでエラーがありました."
                 outputStr = outputStr & vbCrLf & " " & ex.Message
                 outputStr = outputStr & vbCrLf & "のエラーがありました."
@@ -722,6 +729,10 @@ L1:         Next
                 'ファイルを閉じる
                 rStreamWriter.Close()
             Catch ex As Exception
+                Try
+                    rStreamWriter.Close()
+                Catch exClose As Exception
+                End Try
                 outputStr = "GetSaveNameList、保存でエラーがありました."
                 outputStr = outputStr & vbCrLf & " " & ex.Message
                 outputStr = outputStr & vbCrLf & "のエラーがありました."
@@ -766,6 +777,7 @@ L1:         Next
                 rStreamReader.Close()
 
             Catch ex As Exception
+                rStreamReader.Close()
                 outputStr = "GetSaveFolderHistory、読み込みでエラーがありました."
                 outputStr = outputStr & vbCrLf & " " & ex.Message
                 outputStr = outputStr & vbCrLf & "のエラーがありました."
@@ -794,6 +806,10 @@ L1:         Next
                 'ファイルを閉じる
                 rStreamWriter.Close()
             Catch ex As Exception
+                Try
+                    rStreamWriter.Close()
+                Catch exClose As Exception
+                End Try
                 outputStr = "GetSaveFolderHistory、保存でエラーがありました."
                 outputStr = outputStr & vbCrLf & " " & ex.Message
                 outputStr = outputStr & vbCrLf & "のエラーがありました."

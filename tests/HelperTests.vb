@@ -54,4 +54,30 @@ Public Class HelperTests
         Assert.Equal(eRetCode.ok, pChkCurrText2ComboBoxItems(objCmb))
     End Sub
 
+    <Fact>
+    Sub FileCountCountsEveryFile()
+        Assert.Equal(3, pGetPath2FileCount(MakeFolder("a.txt", "b.txt", "c.txt"), "txt", False))
+        Assert.Equal(0, pGetPath2FileCount(MakeFolder(), "txt", False))
+    End Sub
+
+    <Fact>
+    Sub FileListsTakeExtensionsWithDots()
+        Dim strPath As String = MakeFolder("a.txt", "b.dat")
+        Dim pinfFiles() As pinfFile = Nothing
+
+        Assert.Equal(eRetCode.ok, pGetPath2FileListNet(strPath, pinfFiles, 0, False, ".txt"))
+        Assert.Equal({"a.txt"}, Array.ConvertAll(pinfFiles, Function(f) f.Name))
+
+        Assert.Equal(eRetCode.ok, pGetPath2FileList(strPath, pinfFiles, 0, False, ".txt", False, False))
+        Assert.Equal({"a.txt"}, Array.ConvertAll(pinfFiles, Function(f) f.Name))
+    End Sub
+
+    <Fact>
+    Sub LastPathNameOfHiddenFolderIsItsOwnName()
+        Dim strPath As String = MakeFolder()
+        Directory.CreateDirectory(Path.Combine(strPath, ".hid"))
+
+        Assert.Equal(".hid", pGetFilePathName2LastPathName(strPath & "\.hid"))
+    End Sub
+
 End Class

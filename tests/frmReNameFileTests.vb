@@ -153,6 +153,18 @@ Public Class frmReNameFileTests
                      Assert.Equal("a_x.txt", lstErr(0))
                      Assert.Equal("--> 同一ファイル名が存在している.a_y.txt", lstErr(1))
                      Assert.StartsWith("--> 元ファイル名を置換しました.", lstErr(2))
+
+                     ' A clashing source that can no longer be renamed is logged and the run ends.
+                     File.WriteAllText(Path.Combine(strPath, "c_x.txt"), "")
+                     File.WriteAllText(Path.Combine(strPath, "c_y.txt"), "")
+                     frm.CmdRefresh.PerformClick()
+                     File.Delete(Path.Combine(strPath, "c_x.txt"))
+
+                     frm.CmdStart.PerformClick()
+
+                     Assert.StartsWith("--> 処理エラー:", Items(frm.LstLogErr)(2))
+                     Assert.True(frm.CmdStart.Enabled)
+                     Assert.DoesNotContain("c_x.txt", Items(frm.lstFileMoto))
                  End Sub)
     End Sub
 
