@@ -583,9 +583,9 @@ L0:
                         '変更ファイル名があるか.
                         retcode = pChk_File(str2File)
 
-                        ' A name that differs only in letter case finds the source itself, which
-                        ' is no clash on a case-insensitive file system.
-                        If retcode = eRetCode.ok And StrComp(str1File, str2File, CompareMethod.Text) <> 0 Then
+                        ' A name that differs only in letter case finds the source itself on a
+                        ' case-insensitive file system; it clashes only when the folder lists it.
+                        If retcode = eRetCode.ok And (StrComp(str1File, str2File, CompareMethod.Text) <> 0 Or lstFileMoto.Items.Contains(stringItem)) Then
                             'file exist
                             'ログ表示...["重複ファイル"]
 
