@@ -585,7 +585,7 @@ L0:
 
                         ' A name that differs only in letter case finds the source itself on a
                         ' case-insensitive file system; it clashes only when the folder lists it.
-                        If retcode = eRetCode.ok And (StrComp(str1File, str2File, CompareMethod.Text) <> 0 Or lstFileMoto.Items.Contains(stringItem)) Then
+                        If retcode = eRetCode.ok AndAlso (StrComp(str1File, str2File, CompareMethod.Text) <> 0 OrElse lstFileMoto.Items.Contains(stringItem)) Then
                             'file exist
                             'ログ表示...["重複ファイル"]
 
