@@ -21,7 +21,7 @@ Partial Class frmUpDateHistory
     Private Sub InitializeComponent()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmUpDateHistory))
         Me.txtHistory = New System.Windows.Forms.TextBox()
-        Me.txtAppMusicFilePath = New System.Windows.Forms.TextBox()
+        Me.txtAuthor = New System.Windows.Forms.TextBox()
         Me.SuspendLayout()
         '
         'txtHistory
@@ -35,14 +35,14 @@ Partial Class frmUpDateHistory
         Me.txtHistory.TabIndex = 23
         Me.txtHistory.TabStop = False
         '
-        'txtAppMusicFilePath
+        'txtAuthor
         '
-        Me.txtAppMusicFilePath.Font = New System.Drawing.Font("Meiryo UI", 14.25!, System.Drawing.FontStyle.Bold)
-        Me.txtAppMusicFilePath.Location = New System.Drawing.Point(12, 12)
-        Me.txtAppMusicFilePath.Name = "txtAppMusicFilePath"
-        Me.txtAppMusicFilePath.Size = New System.Drawing.Size(647, 33)
-        Me.txtAppMusicFilePath.TabIndex = 22
-        Me.txtAppMusicFilePath.TabStop = False
+        Me.txtAuthor.Font = New System.Drawing.Font("Meiryo UI", 14.25!, System.Drawing.FontStyle.Bold)
+        Me.txtAuthor.Location = New System.Drawing.Point(12, 12)
+        Me.txtAuthor.Name = "txtAuthor"
+        Me.txtAuthor.Size = New System.Drawing.Size(647, 33)
+        Me.txtAuthor.TabIndex = 22
+        Me.txtAuthor.TabStop = False
         '
         'frmUpDateHistory
         '
@@ -50,7 +50,7 @@ Partial Class frmUpDateHistory
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(670, 256)
         Me.Controls.Add(Me.txtHistory)
-        Me.Controls.Add(Me.txtAppMusicFilePath)
+        Me.Controls.Add(Me.txtAuthor)
         Me.Font = New System.Drawing.Font("Meiryo UI", 14.25!, System.Drawing.FontStyle.Bold)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedToolWindow
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
@@ -66,5 +66,5 @@ Partial Class frmUpDateHistory
 
     End Sub
     Friend WithEvents txtHistory As System.Windows.Forms.TextBox
-    Friend WithEvents txtAppMusicFilePath As System.Windows.Forms.TextBox
+    Friend WithEvents txtAuthor As System.Windows.Forms.TextBox
 End Class

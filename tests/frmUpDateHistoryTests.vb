@@ -9,9 +9,9 @@ Public Class frmUpDateHistoryTests
                      Dim frmHistory = Assert.IsType(Of frmUpDateHistory)(objCloser.Dialog)
                      Assert.StartsWith("更新履歴", frmHistory.txtHistory.Text)
                      Assert.Contains("2017/04/21", frmHistory.txtHistory.Text)
-                     Assert.Equal("by Aldafen", frmHistory.txtAppMusicFilePath.Text)
+                     Assert.Equal("by Aldafen", frmHistory.txtAuthor.Text)
                      Assert.True(frmHistory.txtHistory.ReadOnly)
-                     Assert.True(frmHistory.txtAppMusicFilePath.ReadOnly)
+                     Assert.True(frmHistory.txtAuthor.ReadOnly)
                  End Sub)
     End Sub
 
