@@ -420,7 +420,7 @@ Public Class frmReNameFile
             lstLog.Items.Clear()
         End If
 L0:
-        GetFileListFrom = CStr(lngResult)
+        GetFileListFrom = lngResult
 
         pShowMessageLabel(Me, lblMsg, False, "ファイル検索中です...")
         Application.DoEvents()
@@ -664,7 +664,6 @@ L1:         Next
     Private Sub GetSaveNameList(bolGet As eGetSave)
 
         Dim i As Integer
-        Dim intFNo As Integer
         Dim strItem As String, str2Path As String
         Dim outputStr As String
 
@@ -674,7 +673,6 @@ L1:         Next
         strItem = ""
         outputStr = ""
 
-        intFNo = FreeFile() '空いているファイル番号を取得
         str2Path = pAdd_PathFile(strPath, Me.Name & "_name.lst")
 
         If bolGet = eGetSave.eGet Then
@@ -745,7 +743,6 @@ L1:         Next
     Private Sub GetSaveFolderHistory(bolGet As eGetSave)
 
         Dim i As Integer
-        Dim intFNo As Integer
         Dim strItem As String, str2Path As String
         Dim outputStr As String
 
@@ -754,7 +751,6 @@ L1:         Next
         strItem = ""
         outputStr = ""
 
-        intFNo = FreeFile() '空いているファイル番号を取得
         str2Path = pAdd_PathFile(strPath, Me.Name & "_Folder.lst")
 
         If bolGet = eGetSave.eGet Then
